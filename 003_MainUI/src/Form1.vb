@@ -54,7 +54,7 @@ Partial Public Class Form1
     ''' Must run only once, since each AddHandler call adds one more subscription and a second run
     ''' would make every worker event fire twice.
     ''' </summary>
-    Private Sub InitializeForm(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub InitializeForm(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Me.Button8.Enabled = False
         Me.Panel1.Enabled = False

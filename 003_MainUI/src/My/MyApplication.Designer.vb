@@ -22,7 +22,7 @@ Namespace My
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateSplashScreen()
-            Me.SplashScreen = Global.MainUI.SplashScreen1
+            Me.SplashScreen = Global.MainUI.Form_splash
         End Sub
     End Class
 End Namespace
