@@ -48,6 +48,11 @@ Friend Module Ui
         End While
     End Sub
 
+    ''' <summary>Raises a control's event as a user's click does: "OnClick", "OnLinkClicked".</summary>
+    Public Sub Raise(ByVal control As Control, ByVal onEvent As String, ByVal e As EventArgs)
+        control.GetType().GetMethod(onEvent, Hidden).Invoke(control, {e})
+    End Sub
+
     ''' <summary>A private field of the form.</summary>
     Public Function Field(ByVal form As Form1, ByVal name As String) As Object
         Return GetType(Form1).GetField(name, Hidden).GetValue(form)

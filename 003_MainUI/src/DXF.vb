@@ -335,7 +335,7 @@ Public Class DXF
                             Case "POINT"
                                 addEscPoint(objectsList, dx, dy)
                             Case "LINE"
-                                If (isSectionValueReady) Then addEscLine(objectsList, dx, dy)
+                                addEscLine(objectsList, dx, dy)
                             Case "TEXT"
                                 addEscText(objectsList, dx, dy)
                             Case "MTEXT"
@@ -523,7 +523,7 @@ Public Class DXF
                         End If
                     Case "66"
 
-                        If value = "1" Then addvertexes = True
+                        If value.Trim = "1" Then addvertexes = True
 
                     Case "10"
 

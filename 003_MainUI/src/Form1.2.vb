@@ -45,13 +45,13 @@ Partial Public Class Form1
             Select Case SelectedUnit
                 ' Only these four unit names set the icon. Any other value leaves IconPath as it
                 ' was from an earlier run.
-                Case "ALVEDEX Inclinometros"
+                Case "epipedo19"
                     IconPath = "http://maps.google.com/mapfiles/kml/paddle/red-circle.png"
-                Case "ALVEDEX Piezometros"
+                Case "epipedo5"
                     IconPath = "http://maps.google.com/mapfiles/kml/paddle/grn-circle.png"
-                Case "Puntos de estación"
+                Case "epipedo7"
                     IconPath = "http://maps.google.com/mapfiles/kml/paddle/blu-circle.png"
-                Case "LanviZa"
+                Case "epipedo8"
                     IconPath = "https://images.example/logo.png"
             End Select
 

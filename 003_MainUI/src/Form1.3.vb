@@ -42,13 +42,13 @@ Partial Public Class Form1
         Dim statei As Integer = 0
         ' Any other unit value leaves IconPath as it was before this run.
         Select Case SelectedUnit
-            Case "Left"
+            Case "epipedo19"
                 IconPath = "left"
-            Case "Right"
+            Case "epipedo5"
                 IconPath = "right"
-            Case "Center"
+            Case "epipedo7"
                 IconPath = "center"
-            Case "Default"
+            Case "epipedo8"
                 IconPath = "default"
         End Select
 
