@@ -1,7 +1,3 @@
-Imports System.Globalization
-Imports System.IO
-Imports System.Text.RegularExpressions
-
 Public Class DxfTests
 
     Private Shared ReadOnly Drawing As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data", "drawing.dxf")
@@ -17,22 +13,9 @@ Public Class DxfTests
         Return form
     End Function
 
-    Private Shared Function Coordinates(ByVal markup As String) As List(Of Double())
-        Return Regex.Matches(markup, "<coordinates>([^<]*)</coordinates>").Cast(Of Match) _
-            .Select(Function(m) m.Groups(1).Value.Split({" "c}, StringSplitOptions.RemoveEmptyEntries) _
-                .SelectMany(Function(t) t.Split(","c)).Select(Function(n) Double.Parse(n, CultureInfo.InvariantCulture)).ToArray()).ToList()
-    End Function
-
-    ''' <summary>Asserts that lon, lat at index i stand for the grid point x, y.</summary>
-    Private Shared Sub AssertGrid(ByVal c As Double(), ByVal i As Integer, ByVal x As Double, ByVal y As Double)
-        Dim grid As New wg2gs.Classwg2gs()
-        Assert.InRange(CDbl(grid.xegsa(c(i), c(i + 1))), x - 0.05, x + 0.05)
-        Assert.InRange(CDbl(grid.yegsa(c(i), c(i + 1))), y - 0.05, y + 0.05)
-    End Sub
-
     <Fact>
     Public Sub ConvertsTheDrawingLayerByLayerIntoKml()
-        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".kml")
+        Dim kml As String = Ui.NewKmlPath()
         Dim form As Form1 = FormWithFiles(kml)
         Try
             Ui.Raise(form.PictureBox2, "OnClick", EventArgs.Empty)
@@ -52,24 +35,24 @@ Public Class DxfTests
             Assert.Contains("<href>right</href>", survey)
             Assert.Contains("<color>#ff0000ff</color>", survey)
             Assert.Contains("<name>P1 north</name>", survey)
-            Dim points = Coordinates(survey)
-            AssertGrid(points(0), 0, 476010, 4205980)
+            Dim points = Ui.Coordinates(survey)
+            Ui.AssertGrid(points(0), 0, 476010, 4205980)
             Assert.Equal(12.5, points(0)(2))
-            AssertGrid(points(1), 0, 476020, 4205990)
+            Ui.AssertGrid(points(1), 0, 476020, 4205990)
 
             Assert.Contains("<color>#ffff0000</color>", roads)
-            Dim paths = Coordinates(roads)
+            Dim paths = Ui.Coordinates(roads)
             Assert.Equal(3, paths.Count)
             ' The line, then the polyline, then the lightweight polyline closed back to its start.
-            AssertGrid(paths(0), 0, 476510, 4206480)
-            AssertGrid(paths(0), 3, 476610, 4206580)
+            Ui.AssertGrid(paths(0), 0, 476510, 4206480)
+            Ui.AssertGrid(paths(0), 3, 476610, 4206580)
             Assert.Equal({1.0, 2.0}, {paths(0)(2), paths(0)(5)})
             Assert.Equal(6, paths(1).Length)
-            AssertGrid(paths(1), 0, 476110, 4206080)
-            AssertGrid(paths(1), 3, 476210, 4206130)
+            Ui.AssertGrid(paths(1), 0, 476110, 4206080)
+            Ui.AssertGrid(paths(1), 3, 476210, 4206130)
             Assert.Equal({5.0, 6.0}, {paths(1)(2), paths(1)(5)})
             Assert.Equal(12, paths(2).Length)
-            AssertGrid(paths(2), 6, 476410, 4206380)
+            Ui.AssertGrid(paths(2), 6, 476410, 4206380)
             Assert.Equal(paths(2).Take(3), paths(2).Skip(9))
             Assert.Equal(7.0, paths(2)(2))
         Finally
@@ -80,7 +63,7 @@ Public Class DxfTests
 
     <Fact>
     Public Sub CancelEndsTheRunWithoutWritingAFile()
-        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".kml")
+        Dim kml As String = Ui.NewKmlPath()
         Dim form As Form1 = FormWithFiles(kml)
         Try
             form.Button8.PerformClick()
@@ -161,7 +144,7 @@ Public Class DxfTests
     <Fact>
     Public Sub KmlWriterWritesDotDecimalsAndPathsAsLonLatHeightTriples()
         Dim culture As CultureInfo = CultureInfo.CurrentCulture
-        Dim kml As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".kml")
+        Dim kml As String = Ui.NewKmlPath()
         CultureInfo.CurrentCulture = New CultureInfo("de-DE")
         Try
             Dim doc As New KML.Document

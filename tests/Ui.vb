@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' Starts Form1 as the program does and drives its handlers on the test's thread: messages are
 ''' pumped while the worker runs, and every message box is closed as soon as it shows.
@@ -61,5 +59,23 @@ Friend Module Ui
     Public Sub SetField(ByVal form As Form1, ByVal name As String, ByVal value As Object)
         GetType(Form1).GetField(name, Hidden).SetValue(form, value)
     End Sub
+
+    Public Function Coordinates(ByVal markup As String) As List(Of Double())
+        Return Regex.Matches(markup, "<coordinates>([^<]*)</coordinates>").Cast(Of Match) _
+            .Select(Function(m) m.Groups(1).Value.Split({" "c}, StringSplitOptions.RemoveEmptyEntries) _
+                .SelectMany(Function(t) t.Split(","c)).Select(Function(n) Double.Parse(n, CultureInfo.InvariantCulture)).ToArray()).ToList()
+    End Function
+
+    ''' <summary>Asserts that lon, lat at index i stand for the grid point x, y.</summary>
+    Public Sub AssertGrid(ByVal c As Double(), ByVal i As Integer, ByVal x As Double, ByVal y As Double)
+        Dim grid As New wg2gs.Classwg2gs()
+        Assert.InRange(CDbl(grid.xegsa(c(i), c(i + 1))), x - 0.05, x + 0.05)
+        Assert.InRange(CDbl(grid.yegsa(c(i), c(i + 1))), y - 0.05, y + 0.05)
+    End Sub
+
+    '''<summary>A path in the temporary folder for a KML file not written yet.</summary>
+    Public Function NewKmlPath() As String
+        Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".kml")
+    End Function
 
 End Module

@@ -136,7 +136,7 @@ Public Class Classwg2gs
         ' smaller eastings.
         RQ = FE + N5 * N * (V1 + V2)
         V7 = System.Math.Pow(AL, 2) / 2 + (5 - T + 9 * ETA + 4 * System.Math.Pow(ETA, 2)) * System.Math.Pow(AL, 4) / 24
-        V8 = (61 - 58 * T + System.Math.Pow(T, 2) + 600 * ETA - 330 * EPS2) * System.Math.Pow(AL, 6) / 120
+        V8 = (61 - 58 * T + System.Math.Pow(T, 2) + 600 * ETA - 330 * EPS2) * System.Math.Pow(AL, 6) / 720
         ' No false northing is added, so the northing is the scaled meridian distance from the
         ' equator and is negative south of it.
         UP = N5 * (M + N * System.Math.Tan(V4) * (V7 + V8))
@@ -254,7 +254,7 @@ Public Class Classwg2gs
         V2 = (5 - 18 * T + System.Math.Pow(T, 2) + 72 * ETA - 58 * EPS2) * System.Math.Pow(AL, 5) / 120
         RQ = FE + N5 * N * (V1 + V2)
         V7 = System.Math.Pow(AL, 2) / 2 + (5 - T + 9 * ETA + 4 * System.Math.Pow(ETA, 2)) * System.Math.Pow(AL, 4) / 24
-        V8 = (61 - 58 * T + System.Math.Pow(T, 2) + 600 * ETA - 330 * EPS2) * System.Math.Pow(AL, 6) / 120
+        V8 = (61 - 58 * T + System.Math.Pow(T, 2) + 600 * ETA - 330 * EPS2) * System.Math.Pow(AL, 6) / 720
         UP = N5 * (M + N * System.Math.Tan(V4) * (V7 + V8))
 
         Return UP

@@ -64,6 +64,7 @@ Partial Public Class Form1
 
         ' _secondText holds the folder the executable runs from.
         _secondText = My.Application.Info.DirectoryPath
+        LatestVersion = My.Application.Info.Version.ToString
 
         AddHandler ConversionWorker.DoWork, AddressOf ConvertWorker_DoWork
         AddHandler ConversionWorker.ProgressChanged, AddressOf OnWorkerProgressChanged
