@@ -73,7 +73,7 @@ Friend Module Ui
         Assert.InRange(CDbl(grid.yegsa(c(i), c(i + 1))), y - 0.05, y + 0.05)
     End Sub
 
-    '''<summary>A path in the temporary folder for a KML file not written yet.</summary>
+    ''' <summary>A path in the temporary folder for a KML file not written yet.</summary>
     Public Function NewKmlPath() As String
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString() & ".kml")
     End Function
