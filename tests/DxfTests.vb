@@ -90,7 +90,7 @@ Public Class DxfTests
             Assert.Equal({476001.5, 4205998, 12.5}, {pt.X, pt.Y, pt.Z})
             Assert.Equal("P1 north", doc.textsList.Single().Text)
             Assert.Equal(2.5, doc.textsList.Single().Height)
-            ' The header's own 10/20/30 precede group 66 and are not vertices; a vertex's 70 does
+            ' The header's own 10/20/30 follow group 66 and are not vertices; a vertex's 70 does
             ' not change the polyline's closed flag.
             Dim pl As DXF.dxfPolyline = doc.polylinesList.Single()
             Assert.Equal({476101.5, 4206098, 5, 476201.5, 4206148, 6}, pl.Vertices)

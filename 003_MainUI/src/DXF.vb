@@ -488,9 +488,9 @@ Public Class DXF
             dxfLwpolylines.Add(newLwpolyline)
         End Sub
         ''' <summary>
-        ''' dxfValues holds the POLYLINE header followed by its VERTEX pairs. Header coordinates
-        ''' come before group 66 and are skipped. After 66 = "1", each vertex adds x+dx, y+dy and an
-        ''' unshifted z.
+        ''' dxfValues holds the POLYLINE header followed by its VERTEX pairs. Vertices start at the
+        ''' first "0"/"VERTEX" pair, so the header's coordinates are skipped wherever group 66 stands.
+        ''' Each vertex adds x+dx, y+dy and an unshifted z.
         ''' </summary>
         Private Sub addEscPolyline(ByVal dxfValues As List(Of String), ByVal dx As Double, ByVal dy As Double)
             Dim i As Integer
@@ -521,9 +521,9 @@ Public Class DXF
                                     newPolyline.closed = True
                             End Select
                         End If
-                    Case "66"
+                    Case "0"
 
-                        If value.Trim = "1" Then addvertexes = True
+                        If value = "VERTEX" Then addvertexes = True
 
                     Case "10"
 
