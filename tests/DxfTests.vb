@@ -154,11 +154,15 @@ Public Class DxfTests
             folder.addPlacemark(New KML.Placemark With {.lng = 23.5, .lat = 37.25, .z = 100.5})
             folder.addPath(New KML.Path With {.coordinates = New List(Of Double) From {23.5, 37.25, 1.5, 23.75, 37.5, 2}})
             doc.addFolder(folder)
+            doc.addPathStyle(New KML.pathStyle With {.styleName = "Road", .lineWidth = 2.5})
+            doc.addPath(New KML.Path With {.coordinates = New List(Of Double) From {23.25, 37, 3}})
             doc.save()
             Dim text As String = File.ReadAllText(kml)
             Assert.Contains("<Folder><name>Layer</name>", text)
             Assert.Contains("<coordinates>23.5,37.25,100.5</coordinates>", text)
             Assert.Contains("<coordinates>23.5,37.25,1.5 23.75,37.5,2 </coordinates>", text)
+            Assert.Contains("<Style id=""Road""><LineStyle><color></color><width>2.5</width>", text)
+            Assert.Contains("<coordinates>23.25,37,3 </coordinates>", text)
         Finally
             CultureInfo.CurrentCulture = culture
             File.Delete(kml)

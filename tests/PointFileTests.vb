@@ -50,6 +50,8 @@ Public Class PointFileTests
             Assert.StartsWith(message, Ui.Messages.Single())
             Assert.True(form.Button6.Enabled)
             Assert.False(File.Exists(kml))
+            ' The point file is closed again, so nothing else is kept from opening it.
+            File.Open(form.TextBox4.Text, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
         Finally
             form.Dispose()
         End Try

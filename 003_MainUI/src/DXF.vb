@@ -308,6 +308,7 @@ Public Class DXF
             ' writing.
             fileStream = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
             eReader = New StreamReader(fileStream, cEncd)
+            Try
 
             Do While eReader.Peek >= 0
                 dxfKey = eReader.ReadLine
@@ -420,10 +421,12 @@ Public Class DXF
                 End If
 
             Loop
+            Finally
             eReader.Close()
             fileStream.Close()
             eReader.Dispose()
             fileStream.Dispose()
+            End Try
         End Sub
 
         ''' <summary>

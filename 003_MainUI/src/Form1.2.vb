@@ -60,7 +60,7 @@ Partial Public Class Form1
 
             Try 'leer fichero de puntos y pasarlo a la lista de puntos**************************************
 
-                Dim sreader As New StreamReader(_coordinatesFilePath)
+                Using sreader As New StreamReader(_coordinatesFilePath)
                 While sreader.Peek >= 0
                     Dim str As String = sreader.ReadLine
                     'Para que salte si la línea está vacía
@@ -126,6 +126,7 @@ Partial Public Class Form1
                         End If
                     End If
                 End While
+                End Using
             Catch ex As Exception
                 ' This outer handler catches failures opening or reading the file, as opposed to
                 ' parsing a line.

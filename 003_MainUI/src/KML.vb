@@ -57,9 +57,9 @@ Public Class KML
         End Sub
 
         ''' <summary>
-        ''' Writes the fixed header lines, then placemark styles, then placemarks, then folders,
-        ''' then the fixed closing lines. Each formatter returns one complete element, so the fixed
-        ''' lines before and after the loops must stay paired.
+        ''' Writes the fixed header lines, then placemark styles, path styles, placemarks, paths and
+        ''' folders, then the fixed closing lines. Each formatter returns one complete element, so
+        ''' the fixed lines before and after the loops must stay paired.
         ''' </summary>
         Public Sub save()
 
@@ -73,7 +73,7 @@ Public Class KML
             ' With AutoFlush on, every Write reaches the file at once, so a failure part way
             ' through leaves the lines written so far on disk.
             myKMLwriter.AutoFlush = True
-
+            Try
 
             myKMLwriter.WriteLine(Chr(&H3C) + Chr(&H3F) + Chr(&H78) + Chr(&H6D) + Chr(&H6C) + Chr(&H20) + Chr(&H76) + Chr(&H65) + Chr(&H72) + Chr(&H73) + Chr(&H69) + Chr(&H6F) + Chr(&H6E) + Chr(&H3D) + Chr(&H22) + Chr(&H31) + Chr(&H2E) + Chr(&H30) + Chr(&H22) + Chr(&H20) + Chr(&H65) + Chr(&H6E) + Chr(&H63) + Chr(&H6F) + Chr(&H64) + Chr(&H69) + Chr(&H6E) + Chr(&H67) + Chr(&H3D) + Chr(&H22) + Chr(&H55) + Chr(&H54) + Chr(&H46) + Chr(&H2D) + Chr(&H38) + Chr(&H22) + Chr(&H3F) + Chr(&H3E))
 
@@ -104,12 +104,26 @@ Public Class KML
                 Next
             End If
 
+            If (myPathStyles.Count > 0) Then
+                For Each myPathStyle As pathStyle In myPathStyles
+                    Dim myKMLencoder As New KmlWriter
+                    myKMLwriter.Write(myKMLencoder.FormatPathStyle(myPathStyle))
+                Next
+            End If
+
 
             If (myPlacemarks.Count > 0) Then
                 Dim k As Integer
                 For k = 0 To myPlacemarks.Count - 1
                     Dim myKMLencoder As New KmlWriter
                     myKMLwriter.Write(myKMLencoder.FormatPlacemark(myPlacemarks(k)))
+                Next
+            End If
+
+            If (myPaths.Count > 0) Then
+                For Each myPath As Path In myPaths
+                    Dim myKMLencoder As New KmlWriter
+                    myKMLwriter.Write(myKMLencoder.FormatPath(myPath))
                 Next
             End If
 
@@ -127,8 +141,10 @@ Public Class KML
 
             myKMLwriter.WriteLine(Chr(&H3C) + Chr(&H2F) + Chr(&H6B) + Chr(&H6D) + Chr(&H6C) + Chr(&H3E))
 
+            Finally
             myKMLwriter.Close()
             myKMLwriter.Dispose()
+            End Try
         End Sub
 
     End Class
