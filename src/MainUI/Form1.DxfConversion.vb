@@ -527,7 +527,7 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub OpenFirstLink_LinkClicked(ByVal sender As Object, _
+    Private Sub OpenMailLink_LinkClicked(ByVal sender As Object, _
                            ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) _
         Handles LinkLabel1.LinkClicked
         Process.Start("mailto:" & "support@mail.example")
@@ -535,14 +535,14 @@ Partial Public Class Form1
 
     End Sub
 
-    Private Sub OpenSecondLink_LinkClicked(ByVal sender As Object, _
+    Private Sub OpenHelpPage_LinkClicked(ByVal sender As Object, _
                            ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) _
         Handles LinkLabel3.LinkClicked
         ' A relative name, opened through the shell relative to the current directory.
         Process.Start("viewdxf.htm")
     End Sub
 
-    Private Sub HandleEmptyClick(ByVal sender As Object, _
+    Private Sub HandlePictureBox9Click(ByVal sender As Object, _
                            ByVal e As System.EventArgs) _
         Handles PictureBox9.Click
 

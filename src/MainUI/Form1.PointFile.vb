@@ -230,10 +230,10 @@ Partial Public Class Form1
 
     End Sub
     ' MENÚ .********************************************************************************
-    Private Sub HandleUnusedClick(sender As Object, e As EventArgs) Handles GroupBox8.Enter
+    Private Sub HandleGroupBox8Enter(sender As Object, e As EventArgs) Handles GroupBox8.Enter
 
     End Sub
-    Private Sub OpenLinkLabelClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
+    Private Sub OpenForumLink_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles LinkLabel2.LinkClicked
         'abrir link al pulsar
         System.Diagnostics.Process.Start("https://forum.example/tools")
     End Sub

@@ -275,21 +275,21 @@ Partial Public Class Form1
         TextHeight = Convert.ToDouble(Me.NumericUpDown1.Value)
     End Sub
 
-    Private Sub HandleNumericUpDown1MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown1.MouseClick
+    Private Sub HandleNumericUpDown1MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown1.MouseClick
         TextHeight = Convert.ToDouble(Me.NumericUpDown1.Value)
     End Sub
     Private Sub HandleNumericUpDown2ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown2.ValueChanged
         IconScale = Convert.ToDouble(Me.NumericUpDown2.Value)
     End Sub
 
-    Private Sub HandleNumericUpDown2MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown2.MouseClick
+    Private Sub HandleNumericUpDown2MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown2.MouseClick
         IconScale = Convert.ToDouble(Me.NumericUpDown2.Value)
     End Sub
     Private Sub HandleNumericUpDown3ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown3.ValueChanged
         LineWidth = Convert.ToDouble(Me.NumericUpDown3.Value)
     End Sub
 
-    Private Sub HandleNumericUpDown3MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown3.MouseClick
+    Private Sub HandleNumericUpDown3MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NumericUpDown3.MouseClick
         LineWidth = Convert.ToDouble(Me.NumericUpDown3.Value)
     End Sub
     Private Sub HandleRadioButton1CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
@@ -370,7 +370,7 @@ Partial Public Class Form1
     ''' This handler runs when RadioButton9 is checked or unchecked, and builds the three preset
     ''' labels from TextBox5 text.
     ''' </summary>
-    Private Sub HandleTextBox5TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton9.CheckedChanged
+    Private Sub HandleRadioButton9CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton9.CheckedChanged
 
         If Me.RadioButton9.Checked = True Then
             Me.RadioButton12.Text = "Opisio2D=" & Me.TextBox5.Text & " , Bathos=" & Me.TextBox5.Text & "" & Me.TextBox5.Text & "" & Me.TextBox5.Text & ""
@@ -386,7 +386,7 @@ Partial Public Class Form1
     ''' CheckedChanged only if it was not already checked, which rebuilds the same labels a second
     ''' time.
     ''' </summary>
-    Private Sub HandleRadioButton9Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
+    Private Sub HandleTextBox5TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBox5.TextChanged
 
         Me.RadioButton12.Text = "Opisio2D=" & Me.TextBox5.Text & " , Bathos=" & Me.TextBox5.Text & "" & Me.TextBox5.Text & "" & Me.TextBox5.Text & ""
         Me.RadioButton13.Text = "Opisio2D=" & Me.TextBox5.Text & " , Bathos=" & Me.TextBox5.Text & "" & Me.TextBox5.Text & ""
