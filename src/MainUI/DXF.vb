@@ -86,21 +86,21 @@ Public Class DXF
         Dim polyline As dxfPolyline
         Dim npolyFile As List(Of dxfPolyline)
         Dim ipolyFile As Integer
-        Dim tol1FileXYpolyline As List(Of Double)
+        Dim polylineVertices As List(Of Double)
         npolyFile = New List(Of dxfPolyline)
         For Each polyline In dxfFile.polylinesList
 
             checkForFileXYpolyline = True
-            tol1FileXYpolyline = New List(Of Double)
-            tol1FileXYpolyline = polyline.Vertices
+            polylineVertices = New List(Of Double)
+            polylineVertices = polyline.Vertices
             ' Polyline vertices are flat x, y, z triples, so every third value is an X and the
             ' next one its Y. A polyline with no vertices passes and is kept.
-            For ipolyFile = 0 To tol1FileXYpolyline.Count - 1 Step 3
+            For ipolyFile = 0 To polylineVertices.Count - 1 Step 3
 
-                If Not IsXegsaNumber(tol1FileXYpolyline(ipolyFile)) Then
+                If Not IsXegsaNumber(polylineVertices(ipolyFile)) Then
                     checkForFileXYpolyline = False
                 End If
-                If Not IsYegsaNumber(tol1FileXYpolyline(ipolyFile + 1)) Then
+                If Not IsYegsaNumber(polylineVertices(ipolyFile + 1)) Then
                     checkForFileXYpolyline = False
                 End If
             Next ipolyFile
@@ -117,21 +117,21 @@ Public Class DXF
         Dim lwpolyline As dxfLwpolyline
         Dim nlwpolyFile As List(Of dxfLwpolyline)
         Dim ilwpolyFile As Integer
-        Dim tol1FileXYlwpolyline As List(Of Double)
+        Dim lwpolylineVertices As List(Of Double)
         nlwpolyFile = New List(Of dxfLwpolyline)
         For Each lwpolyline In dxfFile.lwpolylinesList
 
             checkForFileXYlwpolyline = True
-            tol1FileXYlwpolyline = New List(Of Double)
-            tol1FileXYlwpolyline = lwpolyline.Vertices
+            lwpolylineVertices = New List(Of Double)
+            lwpolylineVertices = lwpolyline.Vertices
             ' Lightweight polyline vertices are flat x, y pairs, hence Step 2 here and Step 3 for
             ' polylines.
-            For ilwpolyFile = 0 To tol1FileXYlwpolyline.Count - 1 Step 2
+            For ilwpolyFile = 0 To lwpolylineVertices.Count - 1 Step 2
 
-                If Not IsXegsaNumber(tol1FileXYlwpolyline(ilwpolyFile)) Then
+                If Not IsXegsaNumber(lwpolylineVertices(ilwpolyFile)) Then
                     checkForFileXYlwpolyline = False
                 End If
-                If Not IsYegsaNumber(tol1FileXYlwpolyline(ilwpolyFile + 1)) Then
+                If Not IsYegsaNumber(lwpolylineVertices(ilwpolyFile + 1)) Then
                     checkForFileXYlwpolyline = False
                 End If
             Next ilwpolyFile
@@ -434,11 +434,11 @@ Public Class DXF
         ''' it reports UTF-8. Closing the reader also closes the stream.
         ''' </summary>
         Public Function GetFileEncoding(ByVal filePath As String) As System.Text.Encoding
-            Dim x As New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
-            Dim d As New IO.StreamReader(x)
-            d.Read()
-            Dim detected As System.Text.Encoding = d.CurrentEncoding
-            d.Close()
+            Dim fileStream As New System.IO.FileStream(filePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite)
+            Dim reader As New IO.StreamReader(fileStream)
+            reader.Read()
+            Dim detected As System.Text.Encoding = reader.CurrentEncoding
+            reader.Close()
             Return detected
         End Function
 

@@ -39,7 +39,7 @@ Partial Public Class Form1
         Dim pathIndex As Integer = 1
         Dim TxtstyleIndex As Integer = 1
         Dim layerIndex As Integer
-        Dim statei As Integer = 0
+        Dim progress As Integer = 0
         ' Any other unit value leaves IconPath as it was before this run.
         Select Case SelectedUnit
             Case "epipedo19"
@@ -52,8 +52,8 @@ Partial Public Class Form1
                 IconPath = "default"
         End Select
 
-        Dim doc1 As New DXF.Document
-        Dim doc2 As New KML.Document
+        Dim dxfDocument As New DXF.Document
+        Dim kmlDocument As New KML.Document
 
 
         Dim layer As New DXF.dxfLayer
@@ -64,14 +64,14 @@ Partial Public Class Form1
         styleId = ""
 
         StatusText = "Analyzying DXF-file, Adding extended entity data..."
-        statei = 1
+        progress = 1
         ' The fixed sleeps add about 5 seconds plus 0.1 seconds per layer, e.g. 6 seconds for 10
         ' layers.
         Threading.Thread.Sleep(1000)
-        ConversionWorker.ReportProgress(statei, CObj(StatusText))
+        ConversionWorker.ReportProgress(progress, CObj(StatusText))
         ' The file is read before the first cancellation check, so a cancel during reading only
         ' takes effect after it returns.
-        doc1.readFile(InputPath, OffsetX, OffsetY) 'Reading DXF file
+        dxfDocument.readFile(InputPath, OffsetX, OffsetY) 'Reading DXF file
 
         If ConversionWorker.CancellationPending Then
             e.Cancel = True
@@ -80,17 +80,17 @@ Partial Public Class Form1
 
 
             StatusText = "Checking input parameters correctly..."
-            statei = 2
+            progress = 2
             Threading.Thread.Sleep(1000)
-            ConversionWorker.ReportProgress(statei, CObj(StatusText))
+            ConversionWorker.ReportProgress(progress, CObj(StatusText))
 
             ' On failure the error is shown at 100 and held for 2.5 seconds so it can be read.
             ' Setting e.Cancel then ends the run as cancelled, without saving.
-            If DXF.checkEgsa(doc1, OffsetX, OffsetY) = False Then
+            If DXF.checkEgsa(dxfDocument, OffsetX, OffsetY) = False Then
                 StatusText = "Error: Input parameters failed..."
-                statei = 100
+                progress = 100
                 Threading.Thread.Sleep(1000)
-                ConversionWorker.ReportProgress(statei, CObj(StatusText))
+                ConversionWorker.ReportProgress(progress, CObj(StatusText))
                 Threading.Thread.Sleep(2500)
                 ConversionWorker.CancelAsync()
                 e.Cancel = True
@@ -103,23 +103,23 @@ Partial Public Class Form1
             Else
 
                 StatusText = "Generating KML-file..."
-                statei = 3
+                progress = 3
                 Threading.Thread.Sleep(1000)
-                ConversionWorker.ReportProgress(statei, CObj(StatusText))
+                ConversionWorker.ReportProgress(progress, CObj(StatusText))
 
 
                 Threading.Thread.Sleep(1000)
 
                 ' The name is set before layers are converted, so it applies even when there are
                 ' no layers.
-                doc2.SetName(DocumentName) 'Document name
+                kmlDocument.SetName(DocumentName) 'Document name
 
                 If ConversionWorker.CancellationPending Then
                     e.Cancel = True
                     Exit Sub
                 Else
                     layerIndex = 1
-                    For Each layer In doc1.layersList
+                    For Each layer In dxfDocument.layersList
                         If ConversionWorker.CancellationPending Then
                             e.Cancel = True
                             Exit Sub
@@ -129,10 +129,10 @@ Partial Public Class Form1
                             ' VB "/" divides as floating point and the result is rounded into the
                             ' Integer. With 4 layers this gives 27, 51, 75 and 99. With no layers
                             ' the loop never runs, so there is no division by zero.
-                            statei = 3 + 96 / doc1.layersList.Count * layerIndex
+                            progress = 3 + 96 / dxfDocument.layersList.Count * layerIndex
                             layerIndex += 1
                             Threading.Thread.Sleep(100)
-                            ConversionWorker.ReportProgress(statei, CObj(StatusText))
+                            ConversionWorker.ReportProgress(progress, CObj(StatusText))
 
 
                             ' Each flag makes a style get added once per layer, on the first
@@ -154,7 +154,7 @@ Partial Public Class Form1
                                 Dim pt As New DXF.dxfPoint
                                 ' Each enabled option scans its whole entity list once per layer,
                                 ' so the cost grows with layers times entities.
-                                For Each pt In doc1.pointsList
+                                For Each pt In dxfDocument.pointsList
                                     If pt.layerName = layer.name Then
                                         If ifPoint = False Then
                                             styleId2 = "style_p_" & styleIndex.ToString
@@ -188,7 +188,7 @@ Partial Public Class Form1
                                 Dim st As New KML.pathStyle
                                 Dim ln As New DXF.dxfLine
 
-                                For Each ln In doc1.linesList
+                                For Each ln In dxfDocument.linesList
                                     If ln.layerName = layer.name Then
 
 
@@ -236,7 +236,7 @@ Partial Public Class Form1
                                 If Not UseTextLabels Then
                                     Dim st As New KML.placemarkStyle
                                     Dim t As New DXF.dxfText
-                                    For Each t In doc1.textsList
+                                    For Each t In dxfDocument.textsList
                                         If t.layerName = layer.name Then
                                             If ifText = False Then
                                                 styleIdforTXT = "style_t_" & TxtstyleIndex
@@ -280,7 +280,7 @@ Partial Public Class Form1
                                 ' the same counter.
                                 If UseTextLabels = True Then
                                     Dim t As New DXF.dxfText
-                                    For Each t In doc1.textsList
+                                    For Each t In dxfDocument.textsList
                                         If t.layerName = layer.name Then
                                             Dim st As New KML.placemarkStyle
                                             styleIdforTXT = "style_t_d" & TxtstyleIndex
@@ -324,7 +324,7 @@ Partial Public Class Form1
                                 If Not UseTextLabels Then
                                     Dim st As New KML.placemarkStyle
                                     Dim t As New DXF.dxfMtext
-                                    For Each t In doc1.mtextsList
+                                    For Each t In dxfDocument.mtextsList
                                         If t.layerName = layer.name Then
                                             ' ifText is shared with the text block above, so
                                             ' multiline texts on a layer that already has texts
@@ -366,7 +366,7 @@ Partial Public Class Form1
                                 If UseTextLabels Then
 
                                     Dim t As New DXF.dxfMtext
-                                    For Each t In doc1.mtextsList
+                                    For Each t In dxfDocument.mtextsList
                                         If t.layerName = layer.name Then
                                             Dim st As New KML.placemarkStyle
                                             styleIdforTXT = "style_mt_d" & TxtstyleIndex
@@ -408,7 +408,7 @@ Partial Public Class Form1
                                 ifPoint = False
                                 Dim st As New KML.pathStyle
                                 Dim pln As New DXF.dxfPolyline
-                                For Each pln In doc1.polylinesList
+                                For Each pln In dxfDocument.polylinesList
                                     If pln.layerName = layer.name Then
                                         If ifLine = False Then
                                             styleId = "style_pl_" & pathIndex
@@ -442,7 +442,7 @@ Partial Public Class Form1
                                 ' been added to the folder for the polylines.
                                 Dim stL As New KML.pathStyle
                                 Dim lp As New DXF.dxfLwpolyline
-                                For Each lp In doc1.lwpolylinesList
+                                For Each lp In dxfDocument.lwpolylinesList
                                     If lp.layerName = layer.name Then
                                         If ifLine = False Then
                                             styleId = "style_lp_" & pathIndex.ToString
@@ -483,7 +483,7 @@ Partial Public Class Form1
 
                             ' The folder is added even when it is empty, so every layer appears in
                             ' the output.
-                            doc2.addFolder(folder)
+                            kmlDocument.addFolder(folder)
 
                         End If
 
@@ -496,7 +496,7 @@ Partial Public Class Form1
                     StatusText = "Completed!"
                     ConversionWorker.ReportProgress(100, CObj(StatusText))
                     Threading.Thread.Sleep(1000)
-                    doc2.save() 'Save KMLfile
+                    kmlDocument.save() 'Save KMLfile
 
                 End If
             End If
@@ -554,10 +554,10 @@ Partial Public Class Form1
 
         Try
             Dim objDownWebClient As New Net.WebClient
-            Dim strKm As String = objDownWebClient.DownloadString("http://updates.example/version.txt")
+            Dim releaseVersion As String = objDownWebClient.DownloadString("http://updates.example/version.txt")
             ' An exact string match. Any difference, including extra whitespace or a trailing line
             ' break in the downloaded text, is treated as a newer release.
-            If strKm = LatestVersion Then
+            If releaseVersion = LatestVersion Then
                 MessageBox.Show("The current release of DXFViewer is the latest one." & vbCrLf & "No need to update this release!", _
                                 "Information", MessageBoxButtons.OK, MessageBoxIcon.Information, _
                                 MessageBoxDefaultButton.Button1)

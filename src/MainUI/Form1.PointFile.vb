@@ -23,7 +23,7 @@ Partial Public Class Form1
     Private _coordinatesFilePath As String
     Private _documentName As String
     Private _fieldSeparator As String
-    Private _secondText As String
+    Private _programFolder As String
     Private ConversionWorker As BackgroundWorker
 
     Friend WithEvents TextBox2 As System.Windows.Forms.TextBox

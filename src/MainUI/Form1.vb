@@ -62,8 +62,8 @@ Partial Public Class Form1
         Me.RadioButton1.Checked = True
         Me.CheckBox6.Checked = True
 
-        ' _secondText holds the folder the executable runs from.
-        _secondText = My.Application.Info.DirectoryPath
+        ' _programFolder holds the folder the executable runs from.
+        _programFolder = My.Application.Info.DirectoryPath
         LatestVersion = My.Application.Info.Version.ToString
 
         AddHandler ConversionWorker.DoWork, AddressOf ConvertWorker_DoWork
