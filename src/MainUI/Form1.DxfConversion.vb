@@ -68,7 +68,7 @@ Partial Public Class Form1
         ' The fixed sleeps add about 5 seconds plus 0.1 seconds per layer, e.g. 6 seconds for 10
         ' layers.
         Threading.Thread.Sleep(1000)
-        ConversionWorker.ReportProgress(progress, CObj(StatusText))
+        ConversionWorker.ReportProgress(progress, StatusText)
         ' The file is read before the first cancellation check, so a cancel during reading only
         ' takes effect after it returns.
         dxfDocument.readFile(InputPath, OffsetX, OffsetY) 'Reading DXF file
@@ -82,7 +82,7 @@ Partial Public Class Form1
             StatusText = "Checking input parameters correctly..."
             progress = 2
             Threading.Thread.Sleep(1000)
-            ConversionWorker.ReportProgress(progress, CObj(StatusText))
+            ConversionWorker.ReportProgress(progress, StatusText)
 
             ' On failure the error is shown at 100 and held for 2.5 seconds so it can be read.
             ' Setting e.Cancel then ends the run as cancelled, without saving.
@@ -90,7 +90,7 @@ Partial Public Class Form1
                 StatusText = "Error: Input parameters failed..."
                 progress = 100
                 Threading.Thread.Sleep(1000)
-                ConversionWorker.ReportProgress(progress, CObj(StatusText))
+                ConversionWorker.ReportProgress(progress, StatusText)
                 Threading.Thread.Sleep(2500)
                 ConversionWorker.CancelAsync()
                 e.Cancel = True
@@ -105,7 +105,7 @@ Partial Public Class Form1
                 StatusText = "Generating KML-file..."
                 progress = 3
                 Threading.Thread.Sleep(1000)
-                ConversionWorker.ReportProgress(progress, CObj(StatusText))
+                ConversionWorker.ReportProgress(progress, StatusText)
 
 
                 Threading.Thread.Sleep(1000)
@@ -132,7 +132,7 @@ Partial Public Class Form1
                             progress = 3 + 96 / dxfDocument.layersList.Count * layerIndex
                             layerIndex += 1
                             Threading.Thread.Sleep(100)
-                            ConversionWorker.ReportProgress(progress, CObj(StatusText))
+                            ConversionWorker.ReportProgress(progress, StatusText)
 
 
                             ' Each flag makes a style get added once per layer, on the first
@@ -494,7 +494,7 @@ Partial Public Class Form1
                     ' being written. An exception from save ends the worker with an error rather
                     ' than a cancellation.
                     StatusText = "Completed!"
-                    ConversionWorker.ReportProgress(100, CObj(StatusText))
+                    ConversionWorker.ReportProgress(100, StatusText)
                     Threading.Thread.Sleep(1000)
                     kmlDocument.save() 'Save KMLfile
 
