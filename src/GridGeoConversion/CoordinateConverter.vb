@@ -26,7 +26,7 @@ Public Class CoordinateConverter
         secondEccSq = 0.006739497
         'constants for calculating Lat and Lon values.
 
-        Dim scaleFactor, latitude, wgsLat, prevLat, latDegrees, longitude, wgsLon, lonDegrees, meridianArc, mu, nu, piValue, latFactor, latTerm1, latTerm2, latTerm3, lonTerm1, lonTerm2, lonTerm3, rho, tanSq, cartX, shiftedX As Double
+        Dim scaleFactor, latitude, wgsLat, prevLat, latDegrees, longitude, wgsLon, lonDegrees, meridianArc, mu, nu, latFactor, latTerm1, latTerm2, latTerm3, lonTerm1, lonTerm2, lonTerm3, rho, tanSq, cartX, shiftedX As Double
         ' Subtracting the 500000 false easting gives points east of the central meridian a
         ' negative offset, which the longitude formula below turns into a larger longitude.
         Dim eastOffset As Double = 500000 - xegsanumber
@@ -71,9 +71,8 @@ Public Class CoordinateConverter
 
         'Preparing for longitude calculation
 
-        piValue = PI
         ' 48π/360 rad is 24°, the central meridian the easting offset is measured from.
-        centralMeridian = 48 * piValue / 360
+        centralMeridian = 48 * PI / 360
 
         latitude = footLat - latFactor * (latTerm1 - latTerm2 + latTerm3)
 
@@ -104,8 +103,8 @@ Public Class CoordinateConverter
         Next
 
         ' Radians to degrees, for example 0.4189 rad * 360 / 2π ≈ 24.0°.
-        lonDegrees = wgsLon * 360 / (piValue * 2)
-        latDegrees = wgsLat * 360 / (piValue * 2)
+        lonDegrees = wgsLon * 360 / (PI * 2)
+        latDegrees = wgsLat * 360 / (PI * 2)
 
         lonwgs = lonDegrees
 
@@ -134,7 +133,7 @@ Public Class CoordinateConverter
         secondEccSq = 0.006739497
         'constants for calculating Lat and Lon values.
 
-        Dim scaleFactor, latitude, wgsLat, prevLat, latDegrees, longitude, wgsLon, lonDegrees, meridianArc, mu, nu, piValue, latFactor, latTerm1, latTerm2, latTerm3, lonTerm1, lonTerm2, lonTerm3, rho, tanSq, cartX, shiftedX As Double
+        Dim scaleFactor, latitude, wgsLat, prevLat, latDegrees, longitude, wgsLon, lonDegrees, meridianArc, mu, nu, latFactor, latTerm1, latTerm2, latTerm3, lonTerm1, lonTerm2, lonTerm3, rho, tanSq, cartX, shiftedX As Double
         Dim eastOffset As Double = 500000 - xegsanumber
         Dim cartY, shiftedY As Double
         Dim northing As Double = yegsanumber
@@ -173,8 +172,7 @@ Public Class CoordinateConverter
 
         'Preparing for longitude calculation
 
-        piValue = PI
-        centralMeridian = 48 * piValue / 360
+        centralMeridian = 48 * PI / 360
 
         latitude = footLat - latFactor * (latTerm1 - latTerm2 + latTerm3)
 
@@ -199,8 +197,8 @@ Public Class CoordinateConverter
             prevLat = wgsLat
         Next
 
-        lonDegrees = wgsLon * 360 / (piValue * 2)
-        latDegrees = wgsLat * 360 / (piValue * 2)
+        lonDegrees = wgsLon * 360 / (PI * 2)
+        latDegrees = wgsLat * 360 / (PI * 2)
 
         latwgs = latDegrees
 

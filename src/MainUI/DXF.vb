@@ -91,7 +91,6 @@ Public Class DXF
         For Each polyline In dxfFile.polylinesList
 
             checkForFileXYpolyline = True
-            polylineVertices = New List(Of Double)
             polylineVertices = polyline.Vertices
             ' Polyline vertices are flat x, y, z triples, so every third value is an X and the
             ' next one its Y. A polyline with no vertices passes and is kept.
@@ -122,7 +121,6 @@ Public Class DXF
         For Each lwpolyline In dxfFile.lwpolylinesList
 
             checkForFileXYlwpolyline = True
-            lwpolylineVertices = New List(Of Double)
             lwpolylineVertices = lwpolyline.Vertices
             ' Lightweight polyline vertices are flat x, y pairs, hence Step 2 here and Step 3 for
             ' polylines.
@@ -215,7 +213,6 @@ Public Class DXF
     Public Class dxfLayer
         Public name As String
         Public dxfColor As String
-        Private rgbColorValue As String
 
         ''' <summary>
         ''' A negative color number is folded to its absolute value, and anything above 255 maps to
@@ -228,10 +225,8 @@ Public Class DXF
                 If index > 255 Then
                     index = 0
                 End If
-                Dim dxfStringColors As String = My.Resources.hexcolors3
-                Dim dxfColors() As String = dxfStringColors.Split(vbCr)
-                rgbColorValue = dxfColors(index)
-                Return rgbColorValue
+                Dim dxfColors() As String = My.Resources.hexcolors3.Split(vbCr)
+                Return dxfColors(index)
             End Get
         End Property
     End Class
@@ -551,7 +546,6 @@ Public Class DXF
             Dim key As String
             Dim value As String
             Dim dxfText As New dxfText
-            Dim str As String
             Dim sb As StringBuilder
             Dim c As Char
             For i = 0 To dxfValues.Count - 1 Step 2
@@ -571,9 +565,8 @@ Public Class DXF
                         dxfText.Height = my_parse_num(value)
                     ' Only letters, digits and spaces survive, so "A-12.5" is stored as "A125".
                     Case "1"
-                        str = value
                         sb = New StringBuilder
-                        For Each c In str
+                        For Each c In value
                             If Char.IsLetterOrDigit(c) OrElse c = " "c Then
                                 sb.Append(c)
                             End If
@@ -618,10 +611,9 @@ Public Class DXF
 
                 End Select
             Next i
-            Dim str As String = textStr
             Dim sb As New StringBuilder
             Dim c As Char
-            For Each c In str
+            For Each c In textStr
                 If Char.IsLetterOrDigit(c) OrElse c = " "c Then
                     sb.Append(c)
                 End If

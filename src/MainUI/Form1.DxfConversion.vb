@@ -56,7 +56,7 @@ Partial Public Class Form1
         Dim kmlDocument As New KML.Document
 
 
-        Dim layer As New DXF.dxfLayer
+        Dim layer As DXF.dxfLayer
         Dim converter1 As New CoordinateConverter
         Dim styleId As String
         Dim styleIdforTXT As String
@@ -567,8 +567,7 @@ Partial Public Class Form1
                                 "Release Update", MessageBoxButtons.OK, MessageBoxIcon.Information, _
                                 MessageBoxDefaultButton.Button1)
 
-                Dim webStr As String = "http://updates.example"
-                Process.Start(webStr)
+                Process.Start("http://updates.example")
             End If
 
         Catch ex As Exception

@@ -269,12 +269,10 @@ Public Class KML
         ''' </summary>
         Public Function FormatFolder(ByVal e As folder) As String
             Dim g As String = ""
-            Dim myPlacemarks As New List(Of Placemark)
-            Dim myPaths As New List(Of Path)
-            Dim myPlacemarkStyles As New List(Of placemarkStyle)
-            Dim myPathStyles As New List(Of pathStyle)
-            ' These assignments replace the empty lists created above with the folder's own list
-            ' objects.
+            Dim myPlacemarks As List(Of Placemark)
+            Dim myPaths As List(Of Path)
+            Dim myPlacemarkStyles As List(Of placemarkStyle)
+            Dim myPathStyles As List(Of pathStyle)
             myPlacemarks = e.getMyPlacemarks
             myPaths = e.getMyPaths
             myPlacemarkStyles = e.getMyPlacemarkStyles()
