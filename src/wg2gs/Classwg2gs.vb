@@ -60,7 +60,6 @@ Public Class Classwg2gs
         'ELLIPSOIDISCHE KOORDINATEN UMGERECHNET IN KARTEZIAN KOORDINATEN
         AQ = 6378137.0#
         YX = 0.0066943799
-        AD_Calc:
         Dim AD As Double
         AD = AQ / System.Math.Sqrt(1 - YX * System.Math.Pow(System.Math.Sin(LATB), 2))
 
@@ -122,7 +121,7 @@ Public Class Classwg2gs
         ' AL is the longitude offset from the central meridian L0, scaled by cos of latitude. L0 =
         ' 0.41887902 rad is 24 × π / 180.
         AL = System.Math.Cos(V4) * (XGSA - L0)
-        N = A1 / System.Math.Sqrt(1 - 0.00669438 * System.Math.Pow(System.Math.Sin(V4), 2))
+        N = A1 / System.Math.Sqrt(1 - E1 * System.Math.Pow(System.Math.Sin(V4), 2))
         AM = (1 - ES / 4 - 3 * System.Math.Pow(ES, 2) / 64 - 5 * System.Math.Pow(ES, 3) / 256) * V4
         A0 = -(3 * ES / 8 + 3 * System.Math.Pow(ES, 2) / 32 + 45 * System.Math.Pow(ES, 3) / 1024) * System.Math.Sin(2 * V4)
         A2 = (15 * System.Math.Pow(ES, 2) / 256 + 45 * System.Math.Pow(ES, 3) / 1024) * System.Math.Sin(4 * V4)
@@ -244,7 +243,7 @@ Public Class Classwg2gs
         T = System.Math.Pow(System.Math.Tan(V4), 2)
         ETA = EPS2 * System.Math.Pow(System.Math.Cos(V4), 2)
         AL = System.Math.Cos(V4) * (XGSA - L0)
-        N = A1 / System.Math.Sqrt(1 - 0.00669438 * System.Math.Pow(System.Math.Sin(V4), 2))
+        N = A1 / System.Math.Sqrt(1 - E1 * System.Math.Pow(System.Math.Sin(V4), 2))
         AM = (1 - ES / 4 - 3 * System.Math.Pow(ES, 2) / 64 - 5 * System.Math.Pow(ES, 3) / 256) * V4
         A0 = -(3 * ES / 8 + 3 * System.Math.Pow(ES, 2) / 32 + 45 * System.Math.Pow(ES, 3) / 1024) * System.Math.Sin(2 * V4)
         A2 = (15 * System.Math.Pow(ES, 2) / 256 + 45 * System.Math.Pow(ES, 3) / 1024) * System.Math.Sin(4 * V4)
